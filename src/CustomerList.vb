@@ -132,7 +132,7 @@ Private Structure STRUCT_LOCA
     ''' </summary>
     Public Sub Fill()
         '接続設定をアプリケーション構成ファイルより読み込み
-        m_Local.strConnectionString = ConfigurationManager.AppSettings("DbConnectionString")     'DB接続設定
+        ConnectionString = ConfigurationManager.AppSettings("DbConnectionString")     'DB接続設定
         m_Local.int会社CD = CInt(ConfigurationManager.AppSettings("会社CD"))                             '会社CD取得
         m_Local.strAppTitle = "CRMソフトウェア"
 
