@@ -223,9 +223,9 @@ Private Structure STRUCT_LOCA
                         strTemp = ""
                         bolDisp = True
                     ElseIf int = 2 And (i = 0 Or (i Mod 2) = 0) Then
-                        ' A record at an even index starts a new pair. It is only buffered and is
-                        ' shown together with the next record.
-                        bolDisp = False
+                        ' A record at an even index starts a new pair. It is buffered and shown
+                        ' together with the next record, or alone when it is the last.
+                        bolDisp = (i = intCol)
                         strTemp = ""
                     Else
                         ' The separator makes the second record of a pair start at column 選択2.
@@ -264,7 +264,7 @@ Private Structure STRUCT_LOCA
                                 dtmBegin = ""
                             End If
                             str顧客CD = m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString()
-                            strTemp = strTemp & m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|" & m_DataSet.Tables(0).Rows(i).Item("顧客名称").ToString & "様|" & dtmBegin
+                            strTemp = strTemp & "False|" & m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|" & m_DataSet.Tables(0).Rows(i).Item("顧客名称").ToString & "様|" & dtmBegin
 
                     End Select
 
@@ -303,7 +303,7 @@ Private Structure STRUCT_LOCA
         Select Case m_処理区分
             Case en処理区分.RCS分析
 
-                strSQL = "SELECT 顧客CD , 顧客名称"
+                strSQL = "SELECT 顧客CD , 顧客名称 , 来店日"
                 strSQL &= " FROM wk_RCS集計 "
                 strSQL &= " WHERE 会社CD = " & m_Local.int会社CD
                 strSQL &= "  AND 月区分 = " & m_月区分
