@@ -409,9 +409,11 @@ Private Structure STRUCT_LOCA
             strCD = ""
 
             For intIndex = 0 To Me.dgv_顧客リスト.RowCount - 1
-                ' Every grid row is included whether or not it is checked. Single quotes are
-                ' doubled to keep each value inside its SQL literal.
-                strCD &= "'" & dgv_顧客リスト.Item(EN_Grid_列.選択1, intIndex).Value.ToString.Replace("'", "''") & "',"
+                ' Every listed customer is included whether or not it is checked, in the two-per-row
+                ' layout the second one of a row too. Single quotes are doubled to keep each value
+                ' inside its SQL literal.
+                strCD &= "'" & dgv_顧客リスト.Item(EN_Grid_列.顧客CD1, intIndex).Value.ToString.Replace("'", "''") & "',"
+                If dgv_顧客リスト.Item(EN_Grid_列.顧客CD2, intIndex).Value IsNot Nothing Then strCD &= "'" & dgv_顧客リスト.Item(EN_Grid_列.顧客CD2, intIndex).Value.ToString.Replace("'", "''") & "',"
             Next
 
             strCD = strCD.Substring(0, strCD.Length - 1)
