@@ -200,7 +200,7 @@ Partial Class CustomerList
         '
         'col金額_2
         '
-        DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
+        DataGridViewCellStyle5.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleRight
         Me.col金額_2.DefaultCellStyle = DataGridViewCellStyle5
         Me.col金額_2.FillWeight = 70.0!
         Me.col金額_2.HeaderText = "金額"

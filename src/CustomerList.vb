@@ -439,7 +439,7 @@ Private Structure STRUCT_LOCA
 
                     blnRet = m_clsICF.ExecQuery(strSQL)
                     ' On the first failed detail insert, the header and any details already
-                    ' written under this number are deleted, and the loop stops.
+                    ' written under this number are deleted, the loop stops and False is returned.
                     If blnRet = False Then
                         strSQL = "DELETE FROM D_95_送信 WHERE 会社CD = " & m_Local.int会社CD _
                                & " AND 送信予約No = " & dblKey _
@@ -447,7 +447,7 @@ Private Structure STRUCT_LOCA
                                & "DELETE FROM D_96_送信明細 WHERE 会社CD = " & m_Local.int会社CD _
                                & " AND 送信予約No = " & dblKey _
                                & " ; "
-                        blnRet = m_clsICF.ExecQuery(strSQL)
+                        m_clsICF.ExecQuery(strSQL)
                         Exit For
                     End If
 
@@ -457,7 +457,7 @@ Private Structure STRUCT_LOCA
 
                 m_送信予約No = CInt(dblKey)
 
-                Save_配信予約 = True
+                Save_配信予約 = blnRet
 
             End If
 

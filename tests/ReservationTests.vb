@@ -22,7 +22,9 @@ Public Class ReservationTests
               " INSERT INTO M_10_顧客 VALUES (1, '山田太郎', '100-0001', '東京都', '千代田区', '1-1', 'yamada@example.jp', 0)," &
               " (2, '鈴木花子', '530-0001', '大阪府', '北区', '2-2', 'suzuki@example.jp', NULL)," &
               " (3, '佐藤一郎', '460-0001', '愛知県', '中区', '3-3', 'sato@example.jp', 1);" &
-              " INSERT INTO D_95_送信 (会社CD, 送信予約No) VALUES (1, 41), (2, 99);")
+              " INSERT INTO D_95_送信 (会社CD, 送信予約No) VALUES (1, 41), (2, 99);" &
+              " CREATE TEMP TRIGGER 失敗 BEFORE INSERT ON D_96_送信明細 WHEN NEW.送信予約No = 45 AND NEW.顧客CD = 2" &
+              " BEGIN SELECT RAISE(ABORT, '失敗'); END;")
         Using frm As CustomerList = Show("RFM分析", "R=3", "F=2")
             Assert.Equal("000000421", Click(frm, "btn_Mail"))
             Assert.Equal(4L, Query("SELECT 送信区分 FROM D_95_送信 WHERE 会社CD = 1 AND 送信予約No = 42")(0)(0))
@@ -32,6 +34,9 @@ Public Class ReservationTests
                          rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", r.ItemArray)))
             Assert.Equal("000000432", Click(frm, "btn_DMラベル"))
             Assert.Equal("000000443", Click(frm, "btn_DMハガキ"))
+            ' A failed detail insert deletes reservation 45 whole and starts no DM program.
+            Assert.Null(Click(frm, "btn_Mail"))
+            Assert.Equal(0L, Query("SELECT COUNT(*) FROM D_95_送信 WHERE 送信予約No = 45")(0)(0) + Query("SELECT COUNT(*) FROM D_96_送信明細 WHERE 送信予約No = 45")(0)(0))
         End Using
     End Sub
 
