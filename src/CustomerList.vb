@@ -33,13 +33,13 @@ Public Class CustomerList
         EMail
     End Enum
 
-Private Structure STRUCT_LOCA
+Private Structure STRUCT_LOCAL
         Dim int会社CD As Integer
         Dim strAppTitle As String
         Dim strConnectionString As String
     End Structure
 
-    Private m_Local As STRUCT_LOCA                     'このモジュール内部の変数構体
+    Private m_Local As STRUCT_LOCAL                     'このモジュール内部の変数構体
     Private m_clsICF As cls_PelnotraCommonFunction = New cls_PelnotraCommonFunction   'CRMシステム全体で共通の関数群クラス
     Private m_DataSet As DataSet                            '顧客リスト
     Private m_Where As String
@@ -169,7 +169,7 @@ Private Structure STRUCT_LOCA
         Set_顧客リスト()
     End Sub
 
-    Private Sub frmCRM7501_顧客リスト表示_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub CustomerList_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         Dim W_int幅 As Integer = Me.Width
 
         lbl_区分.Width = W_int幅
@@ -186,28 +186,27 @@ Private Structure STRUCT_LOCA
     '　戻値：
     '******************************************************************************
     Private Sub Set_顧客リスト()
-        Dim int As Integer
-        Dim intCol As Integer
+        Dim intPerRow As Integer
+        Dim intLast As Integer
         Dim bolDisp As Boolean
         Dim strTemp As String = ""
-        Dim str顧客CD As String = ""
         Dim strBind() As String
 
         If m_NoDataFlg = False Then
             With m_DataSet.Tables(0)
-                Dim dtmBegin As String
-                intCol = .Rows.Count - 1
+                Dim str来店日 As String
+                intLast = .Rows.Count - 1
 
                 dgv_顧客リスト.Rows.Clear()
 
-                ' intCol is the last row index, so this means more than 13 rows. In that case two
+                ' intLast is the last record index, so this means more than 13 records. In that case two
                 ' records share one grid row, which gives the eight cells of EN_Grid_列.
-                If intCol > 12 Then
+                If intLast > 12 Then
                     'スクロール有りの場合
-                    int = 2
+                    intPerRow = 2
                 Else
                     'スクロール無しの場合
-                    int = 1
+                    intPerRow = 1
                     ' In single-record layout the form is narrowed and the second-record columns
                     ' are hidden. Column 5 is already hidden by the designer.
                     dgv_顧客リスト.Width = 260
@@ -218,14 +217,14 @@ Private Structure STRUCT_LOCA
 
                 End If
 
-                For i As Integer = 0 To intCol
-                    If int = 1 Then
+                For i As Integer = 0 To intLast
+                    If intPerRow = 1 Then
                         strTemp = ""
                         bolDisp = True
-                    ElseIf int = 2 And (i = 0 Or (i Mod 2) = 0) Then
+                    ElseIf intPerRow = 2 And (i = 0 Or (i Mod 2) = 0) Then
                         ' A record at an even index starts a new pair. It is buffered and shown
                         ' together with the next record, or alone when it is the last.
-                        bolDisp = (i = intCol)
+                        bolDisp = (i = intLast)
                         strTemp = ""
                     Else
                         ' The separator makes the second record of a pair start at column 選択2.
@@ -235,36 +234,33 @@ Private Structure STRUCT_LOCA
 
                     Select Case m_処理区分
                         Case en処理区分.RCS分析
-                            dtmBegin = Me.m_clsICF.LongToDate(m_DataSet.Tables(0).Rows(i).Item("来店日").ToString)
-                            If IsDate(dtmBegin) Then
-                                dtmBegin = CDate(dtmBegin).ToString("yyyy/MM/dd")
+                            str来店日 = Me.m_clsICF.LongToDate(m_DataSet.Tables(0).Rows(i).Item("来店日").ToString)
+                            If IsDate(str来店日) Then
+                                str来店日 = CDate(str来店日).ToString("yyyy/MM/dd")
                             Else
-                                dtmBegin = ""
+                                str来店日 = ""
                             End If
-                            str顧客CD = m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString()
                             ' The leading "False" fills the check box cell, so the fields line up
                             ' with EN_Grid_列 as check, code, name, amount.
                             strTemp &= "False|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客名称").ToString & "様|"
-                            strTemp &= dtmBegin
+                            strTemp &= str来店日
 
                         Case en処理区分.デシル分析
-                            str顧客CD = m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString()
                             strTemp &= "False|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客名").ToString & "様|"
                             strTemp &= Format(m_DataSet.Tables(0).Rows(i).Item("金額"), "#,##0").ToString & "円"
 
                         Case en処理区分.RFM分析
-                            dtmBegin = Me.m_clsICF.LongToDate(m_DataSet.Tables(0).Rows(i).Item("来店日").ToString)
-                            If IsDate(dtmBegin) Then
-                                dtmBegin = CDate(dtmBegin).ToString("yyyy/MM/dd")
+                            str来店日 = Me.m_clsICF.LongToDate(m_DataSet.Tables(0).Rows(i).Item("来店日").ToString)
+                            If IsDate(str来店日) Then
+                                str来店日 = CDate(str来店日).ToString("yyyy/MM/dd")
                             Else
-                                dtmBegin = ""
+                                str来店日 = ""
                             End If
-                            str顧客CD = m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString()
-                            strTemp = strTemp & "False|" & m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|" & m_DataSet.Tables(0).Rows(i).Item("顧客名称").ToString & "様|" & dtmBegin
+                            strTemp = strTemp & "False|" & m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|" & m_DataSet.Tables(0).Rows(i).Item("顧客名称").ToString & "様|" & str来店日
 
                     End Select
 
@@ -373,30 +369,30 @@ Private Structure STRUCT_LOCA
         Dim blnRet As Boolean
         Dim intIndex As Integer
         Dim dsTemp As DataSet
-        Dim dblKey As Long
+        Dim lngKey As Long
         Dim strSQL As String = ""
         Dim strCD As String
 
         Save_配信予約 = False
 
         ' The first reservation for a company gets number 1.
-        dblKey = 1
+        lngKey = 1
         strSQL = " SELECT TOP 1 送信予約No FROM D_95_送信  WHERE 会社CD = " & m_Local.int会社CD & " ORDER BY 送信予約No DESC;"
 
         dsTemp = m_clsICF.GetQueryDataSet(strSQL, "t_Tmp")
         If dsTemp.Tables(0).Rows.Count > 0 Then
             ' For example, a highest existing number of 41 gives 42. Val turns a non-numeric value
             ' into 0, which gives 1.
-            dblKey = CLng(Val(dsTemp.Tables(0).Rows(0).Item("送信予約No").ToString) + 1)
+            lngKey = CLng(Val(dsTemp.Tables(0).Rows(0).Item("送信予約No").ToString) + 1)
         End If
         dsTemp.Dispose()
 
-        m_送信予約No = CInt(dblKey)
+        m_送信予約No = CInt(lngKey)
 
         strSQL = " INSERT INTO D_95_送信  (会社CD , 送信予約No , 送信区分 , 件名 , 本文 , 送信開始日付 , 送信開始時間 , 送信終了日付 , 送信終了時間 ,   削除済FLG , 登録日 , 更新日 , 更新時間 ) "
         ' 送信区分 is 4, subject and body are empty, and the start/end dates, times and deletion flag
         ' are 0.
-        strSQL &= " VALUES(" & m_Local.int会社CD & "," & dblKey & ",4,'','',"
+        strSQL &= " VALUES(" & m_Local.int会社CD & "," & lngKey & ",4,'','',"
         strSQL &= "0,0,0,0,0,"
         ' Dates are stored as yyyyMMdd numbers and the time as HHmmss. For example, 14:05:09 is
         ' stored as 140509.
@@ -432,7 +428,7 @@ Private Structure STRUCT_LOCA
                     With dsTemp.Tables(0).Rows(intIndex)
                         ' The VALUES order follows the INSERT column list, and that order differs
                         ' from the en顧客 order.
-                        strSQL &= " VALUES(" & m_Local.int会社CD & "," & dblKey & ",'" & .Item(en顧客.顧客CD).ToString.Replace("'", "''") & "','" & .Item(en顧客.漢字氏名).ToString.Replace("'", "''") & "','" & .Item(en顧客.EMail).ToString.Replace("'", "''") & "','" & .Item(en顧客.郵便番号).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所1).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所2).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所3).ToString.Replace("'", "''") & "',"
+                        strSQL &= " VALUES(" & m_Local.int会社CD & "," & lngKey & ",'" & .Item(en顧客.顧客CD).ToString.Replace("'", "''") & "','" & .Item(en顧客.漢字氏名).ToString.Replace("'", "''") & "','" & .Item(en顧客.EMail).ToString.Replace("'", "''") & "','" & .Item(en顧客.郵便番号).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所1).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所2).ToString.Replace("'", "''") & "','" & .Item(en顧客.住所3).ToString.Replace("'", "''") & "',"
                     End With
                     strSQL &= "0,0,0,"
                     strSQL &= Now.ToString("yyyyMMdd") & "," & Now.ToString("yyyyMMdd") & "," & Now.ToString("HHmmss") & ");"
@@ -442,10 +438,10 @@ Private Structure STRUCT_LOCA
                     ' written under this number are deleted, the loop stops and False is returned.
                     If blnRet = False Then
                         strSQL = "DELETE FROM D_95_送信 WHERE 会社CD = " & m_Local.int会社CD _
-                               & " AND 送信予約No = " & dblKey _
+                               & " AND 送信予約No = " & lngKey _
                                & " ; " _
                                & "DELETE FROM D_96_送信明細 WHERE 会社CD = " & m_Local.int会社CD _
-                               & " AND 送信予約No = " & dblKey _
+                               & " AND 送信予約No = " & lngKey _
                                & " ; "
                         m_clsICF.ExecQuery(strSQL)
                         Exit For
@@ -455,7 +451,7 @@ Private Structure STRUCT_LOCA
 
                 dsTemp.Dispose()
 
-                m_送信予約No = CInt(dblKey)
+                m_送信予約No = CInt(lngKey)
 
                 Save_配信予約 = blnRet
 
