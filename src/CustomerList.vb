@@ -163,7 +163,7 @@ Private Structure STRUCT_LOCAL
                 ' Needs the same two entries as the query. For example, "R=3" is shown as "R3".
                 strTitle = m_RFM(0).ToString.Replace("=", "")
                 strTitle &= " " & m_RFM(1).ToString.Replace("=", "")
-                lbl_区分.Text = "RFM " & strTitle.ToString & "：売上"
+                lbl_区分.Text = "RFM " & strTitle & "：売上"
         End Select
 
         Set_顧客リスト()
@@ -208,12 +208,12 @@ Private Structure STRUCT_LOCAL
                     'スクロール無しの場合
                     intPerRow = 1
                     ' In single-record layout the form is narrowed and the second-record columns
-                    ' are hidden. Column 5 is already hidden by the designer.
+                    ' are hidden. Column 顧客CD2 is already hidden by the designer.
                     dgv_顧客リスト.Width = 260
                     Me.Width = 295
-                    dgv_顧客リスト.Columns.Item(4).Visible = False
-                    dgv_顧客リスト.Columns.Item(6).Visible = False
-                    dgv_顧客リスト.Columns.Item(7).Visible = False
+                    dgv_顧客リスト.Columns.Item(EN_Grid_列.選択2).Visible = False
+                    dgv_顧客リスト.Columns.Item(EN_Grid_列.名称2).Visible = False
+                    dgv_顧客リスト.Columns.Item(EN_Grid_列.金額2).Visible = False
 
                 End If
 
@@ -251,7 +251,7 @@ Private Structure STRUCT_LOCAL
                             strTemp &= "False|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客CD").ToString & "|"
                             strTemp &= m_DataSet.Tables(0).Rows(i).Item("顧客名").ToString & "様|"
-                            strTemp &= Format(m_DataSet.Tables(0).Rows(i).Item("金額"), "#,##0").ToString & "円"
+                            strTemp &= Format(m_DataSet.Tables(0).Rows(i).Item("金額"), "#,##0") & "円"
 
                         Case en処理区分.RFM分析
                             str来店日 = Me.m_clsICF.LongToDate(m_DataSet.Tables(0).Rows(i).Item("来店日").ToString)
@@ -269,7 +269,6 @@ Private Structure STRUCT_LOCAL
                         '改行チェック*****************************
                         strBind = Split(strTemp, "|")
                         dgv_顧客リスト.Rows.Add(strBind)
-                    Else
                     End If
 
                 Next i
@@ -350,11 +349,9 @@ Private Structure STRUCT_LOCAL
         End Select
 
         m_DataSet = m_clsICF.GetQueryDataSet(strSQL, "t_Tmp")
-        If IsNothing(m_DataSet) Then
-        Else
+        If Not IsNothing(m_DataSet) Then
             If m_DataSet.Tables(0).Rows.Count > 0 Then
                 m_NoDataFlg = False
-            Else
             End If
         End If
 
